@@ -129,9 +129,7 @@ Namespace SkyCheckIn
     End Class
     
     '''<remarks/>
-    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433"),  _
-     System.Diagnostics.DebuggerStepThroughAttribute(),  _
-     System.ComponentModel.DesignerCategoryAttribute("code")>  _
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433")>  _
     Public Delegate Sub checkinCompletedEventHandler(ByVal sender As Object, ByVal e As checkinCompletedEventArgs)
     
     '''<remarks/>

@@ -126,9 +126,7 @@ Namespace SkyCheckOut
     End Class
     
     '''<remarks/>
-    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433"),  _
-     System.Diagnostics.DebuggerStepThroughAttribute(),  _
-     System.ComponentModel.DesignerCategoryAttribute("code")>  _
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433")>  _
     Public Delegate Sub checkoutCompletedEventHandler(ByVal sender As Object, ByVal e As checkoutCompletedEventArgs)
     
     '''<remarks/>
