@@ -4,11 +4,17 @@ Public Class InterfacciaSkyTests
     Private ReadOnly sky As New InterfacciaSky
 
     Private Shared Function AvviaStandIn() As String
+        Dim prefisso As String = PrefissoLibero()
+        HotelServices.HotelServices.Avvia(prefisso)
+        Return prefisso
+    End Function
+
+    ' An address on a loopback port where nothing listens.
+    Private Shared Function PrefissoLibero() As String
         Dim porta As New TcpListener(IPAddress.Loopback, 0)
         porta.Start()
         Dim prefisso As String = "http://127.0.0.1:" & CType(porta.LocalEndpoint, IPEndPoint).Port & "/"
         porta.Stop()
-        HotelServices.HotelServices.Avvia(prefisso)
         Return prefisso
     End Function
 
@@ -63,10 +69,7 @@ Public Class InterfacciaSkyTests
 
     <Fact>
     Public Sub NessunServerDaErrore()
-        Dim porta As New TcpListener(IPAddress.Loopback, 0)
-        porta.Start()
-        Punta("http://127.0.0.1:" & CType(porta.LocalEndpoint, IPEndPoint).Port & "/")
-        porta.Stop()
+        Punta(PrefissoLibero())
         Assert.StartsWith("Errore:", sky.EseguiCheckIn("HOTEL01", "K1", "Camera 4", "2026-12-15 10:00"))
         Assert.StartsWith("Errore:", sky.EseguiCheckOut("HOTEL01", "K1", "Camera 4", "2026-12-16 10:00"))
         Assert.StartsWith("Errore:", sky.EseguiGetEvents("U1", "HOTEL01", "K1"))
