@@ -55,10 +55,10 @@ Public Module HotelServices
         contesto.Response.Close()
     End Sub
 
-    ' The value of a request's field; an empty codice_hotel, id_chiave_hotel or descr_camera is a fault.
+    ' The value of a required field (codice_hotel, id_chiave_hotel, descr_camera); an empty one is a fault.
     Private Function Campo(ByVal richiesta As XElement, ByVal nome As String) As String
         Dim valore As String = CStr(richiesta.Element(ns + nome))
-        If String.IsNullOrEmpty(valore) AndAlso nome <> "codice_utente" Then
+        If String.IsNullOrEmpty(valore) Then
             Throw New ArgumentException("Campo mancante: " & nome)
         End If
         Return valore
@@ -98,7 +98,7 @@ Public Module HotelServices
     ' One Event for each line of eventi.txt (codice_hotel;descr_camera;costo;tipo_evento;data_acquisto;descrizione_evento) of the hotel.
     Private Function GetEvents(ByVal richiesta As XElement) As XElement
         Dim codice As String = Hotel(richiesta)
-        If String.IsNullOrEmpty(Campo(richiesta, "codice_utente")) Then
+        If String.IsNullOrEmpty(CStr(richiesta.Element(ns + "codice_utente"))) Then
             Return New XElement(ns + "geteventsResponse", Esito("return", "-1100", "Codice utente mancante"))
         End If
         Dim eventi = From riga In File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "eventi.txt"))
