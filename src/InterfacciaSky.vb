@@ -72,12 +72,12 @@ Public Class InterfacciaSky
             Esito = ListaEventi.id_esito
             DescrizioneEsito = ListaEventi.descr_esito
             StringaRitorno = "Esito:" & Esito & vbTab & DescrizioneEsito
+            ' Eventi holds only this call's events: Nothing when none come back or for "-1100".
+            Eventi = Nothing
             ' For id_esito "-1100", only the outcome line is returned, with no event list and no
             ' empty-list note.
             If Esito <> "-1100" Then
                 If Not (ListaEventi.[Event] Is Nothing) Then
-                    ' Eventi is replaced only when events come back; otherwise it keeps the
-                    ' previous call's list.
                     Eventi = ListaEventi.[Event]
                     For Each eventoSingolo As EventContent In Me.Eventi
                         ' Each event follows "| " with cost, room, type, purchase date and

@@ -52,10 +52,12 @@ Public Class InterfacciaSkyTests
                      sky.EseguiGetEvents("U1", "HOTEL02", "K2"))
         Assert.Equal("Suite 1", Assert.Single(sky.Eventi).descr_camera)
         Assert.Equal(3, sky.EseguiGetEvents("U1", "HOTEL01", "K1").Split("|"c).Length - 1)
-        ' A hotel with no events leaves Eventi as the call before filled it.
+        ' A call with no events, or with -1100, leaves no events from the call before in Eventi.
         Assert.Equal("Esito:0" & vbTab & "OK| Nessun evento consumato", sky.EseguiGetEvents("U1", "HOTEL09", "K9"))
-        Assert.Equal(3, sky.Eventi.Length)
+        Assert.Null(sky.Eventi)
+        sky.EseguiGetEvents("U1", "HOTEL01", "K1")
         Assert.Equal("Esito:-1100" & vbTab & "Codice utente mancante", sky.EseguiGetEvents("", "HOTEL01", "K1"))
+        Assert.Null(sky.Eventi)
     End Sub
 
     <Fact>
