@@ -60,7 +60,6 @@ Public Class InterfacciaSky
 
     Public Function EseguiGetEvents(ByVal CodiceUtente As String, ByVal CodiceHotel As String, ByVal idChiaveHotel As String) As String
         Dim ListaEventi As List
-        ListaEventi = New List
         Dim ObjGetEvents As GetEvents
         ObjGetEvents = New GetEvents
         Dim ControllaValiditaCertificato As NuovaGestioneCertificato
