@@ -40,7 +40,7 @@ Public Class InterfacciaSky
             ' start with "Errore:" instead, so callers check the prefix first.
             Return "Esito:" & Me.Esito & vbTab & Me.DescrizioneEsito & vbTab & Me.PinCorrente
         Catch ex As Exception
-            Return "Errore:" & ex.Message.ToString
+            Return "Errore:" & ex.Message
         End Try
     End Function
 
@@ -54,7 +54,7 @@ Public Class InterfacciaSky
             Me.Esito = ObjCheckOut.checkout(CodiceHotel, idChiaveHotel, DescStanza, orario, Me.DescrizioneEsito)
             Return "Esito:" & Me.Esito & vbTab & Me.DescrizioneEsito
         Catch ex As Exception
-            Return "Errore:" & ex.Message.ToString
+            Return "Errore:" & ex.Message
         End Try
     End Function
 
@@ -89,7 +89,7 @@ Public Class InterfacciaSky
             End If
             Return StringaRitorno
         Catch ex As Exception
-            Return "Errore:" & ex.Message.ToString
+            Return "Errore:" & ex.Message
         End Try
     End Function
 End Class
