@@ -1,4 +1,4 @@
-' The front-desk program's part: runs one job of InterfacciaSky from the command line and prints its reply.
+' The front-desk program's part: makes one call of InterfacciaSky from the command line and prints its reply.
 Module Esempio
     Function Main(ByVal args() As String) As Integer
         Dim sky As New SkyManager.InterfacciaSky

@@ -1,4 +1,4 @@
-' The three jobs of InterfacciaSky against the stand-in HotelServices, started once on a free loopback port.
+' The three calls of InterfacciaSky against the stand-in HotelServices, started once on a free loopback port.
 Public Class InterfacciaSkyTests
     Private Shared ReadOnly indirizzo As String = AvviaStandIn()
     Private ReadOnly sky As New InterfacciaSky
